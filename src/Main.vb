@@ -42,6 +42,7 @@ Public Class Main
 
         ' Setup waits for logon because it reads the open database's connection string and path.
         AddHandler HostApplication.AfterLogon, AddressOf HostApplicationAfterLogon
+        AddHandler HostApplication.BeforeLogoff, AddressOf Application_BeforeLogoff
 
     End Sub
 

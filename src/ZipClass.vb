@@ -183,10 +183,10 @@ Public Class ZipClass
 
             TableName = "PostalDataMX"
 
-        Else ' US?
+        ElseIf TableName = "PostalDataUS" Then
 
-            ' Keeps only the five-digit ZIP, so "123456789" becomes "12345". Input shorter than
-            ' five characters throws.
+            ' Keeps only the five-digit ZIP, so "123456789" becomes "12345"; a Canadian code is
+            ' kept whole. Input shorter than five characters throws.
             Needle = Needle.Substring(0, 5)
 
         End If
@@ -279,6 +279,41 @@ Math.Sin(Deg2Rad(HaystackLat)) _
     End Function
 
 
+    ''' <summary>
+    ''' Fills the file that SearchNew reads from PostalDataUS.csv, PostalDataCA.csv and
+    ''' PostalDataMX.csv in dataFolder. Each row is converted to a PostalCodeImportRecord; a table
+    ''' that GetListTables already lists is left as it is.
+    ''' </summary>
+    Public Sub ImportPostalData(ByVal dataFolder As String)
+
+        Dim tables As New Dictionary(Of String, IEnumerable(Of PostalCodeImportRecord)) From {
+            {"PostalDataUS", New FileHelperEngine(Of PostalCodeImportRecordUS)().ReadFile(dataFolder & "\PostalDataUS.csv").Select(Function(r) r.ConvertToPostalCodeImportRecord())},
+            {"PostalDataCA", New FileHelperEngine(Of PostalCodeImportRecordCA)().ReadFile(dataFolder & "\PostalDataCA.csv").Select(Function(r) r.ConvertToPostalCodeImportRecord())},
+            {"PostalDataMX", New FileHelperEngine(Of PostalCodeImportRecordMX)().ReadFile(dataFolder & "\PostalDataMX.csv").Select(Function(r) r.ConvertToPostalCodeImportRecord())}}
+
+        IO.Directory.CreateDirectory(Application.StartupPath + "\Plugins")
+        Dim ConnectionString As String = "Data Source=" + Application.StartupPath + "\Plugins\ZipData.sqlite;Version=3;Password=" & SqlLiteDBPassword
+        Using conn As New SQLite.SQLiteConnection(ConnectionString)
+            conn.Open()
+            Dim existing = GetListTables(conn)
+            For Each table In tables.Where(Function(t) Not existing.Contains(t.Key))
+                Using sqlite_cmd As New SQLite.SQLiteCommand(conn)
+                    sqlite_cmd.CommandText = "Create Table " + table.Key + " (PostalCode Text, PlaceName Text, State Text, StateAbbr Text, County Text, City Text, Latitude Decimal, Longitude Decimal)"
+                    sqlite_cmd.ExecuteNonQuery()
+                    sqlite_cmd.CommandText = "Insert Into " + table.Key + " Values (@PostalCode, @PlaceName, @State, @StateAbbr, @County, @City, @Latitude, @Longitude)"
+                    For Each record In table.Value
+                        sqlite_cmd.Parameters.Clear()
+                        For Each field In GetType(PostalCodeImportRecord).GetFields()
+                            sqlite_cmd.Parameters.AddWithValue("@" + field.Name, field.GetValue(record))
+                        Next
+                        sqlite_cmd.ExecuteNonQuery()
+                    Next
+                End Using
+            Next
+        End Using
+
+    End Sub
+
     Public Function GetListTables(conn As SQLite.SQLiteConnection) As List(Of String)
 
         Dim lstTables As New List(Of String)
@@ -313,11 +348,11 @@ Math.Sin(Deg2Rad(HaystackLat)) _
     'Radius - Radius of the sphere
     ' - Bearing from starting point in radians
     ' - Distance from starting point in miles
-    Public Function CalculateLatitudeCoordinate(sglLat1 As Single, radius As Single, intBearing As Integer, intDistance As Integer) As Single
+    Public Function CalculateLatitudeCoordinate(sglLat1 As Single, radius As Single, sglBearing As Single, intDistance As Integer) As Single
 
         ' Distance divided by radius is the angular distance in radians, for example 25 /
         ' 3956.0884 is about 0.00632.
-        CalculateLatitudeCoordinate = Math.Asin(Math.Sin(sglLat1) * Math.Cos(intDistance / radius) + Math.Cos(sglLat1) * Math.Sin(intDistance / radius) * Math.Cos(intBearing))
+        CalculateLatitudeCoordinate = Math.Asin(Math.Sin(sglLat1) * Math.Cos(intDistance / radius) + Math.Cos(sglLat1) * Math.Sin(intDistance / radius) * Math.Cos(sglBearing))
 
     End Function
 
@@ -328,9 +363,9 @@ Math.Sin(Deg2Rad(HaystackLat)) _
     'Radius - Radius of the sphere
     '  - Bearing from starting point in radians
     'Distance from starting point in miles
-    Public Function CalculateLongitudeCoordinate(sglLon1 As Single, sglLat1 As Single, sglLat2 As Single, radius As Single, intBearing As Integer, intDistance As Integer) As Single
+    Public Function CalculateLongitudeCoordinate(sglLon1 As Single, sglLat1 As Single, sglLat2 As Single, radius As Single, sglBearing As Single, intDistance As Integer) As Single
 
-        CalculateLongitudeCoordinate = sglLon1 + Math.Atan2(Math.Sin(intBearing) * Math.Sin(intDistance / radius) * Math.Cos(sglLat1), Math.Cos(intDistance / radius) - Math.Sin(sglLat1) * Math.Sin(sglLat2))
+        CalculateLongitudeCoordinate = sglLon1 + Math.Atan2(Math.Sin(sglBearing) * Math.Sin(intDistance / radius) * Math.Cos(sglLat1), Math.Cos(intDistance / radius) - Math.Sin(sglLat1) * Math.Sin(sglLat2))
 
     End Function
 
