@@ -524,9 +524,9 @@ Public Class ZipSearch
       'Open the folder of all the other existing quries (assuming same format of ADF folder)
       queryPath = HostApplication.ActFramework.ActDatabase.DatabasePath().Replace(".ADF", "-database files\Queries\")
       If Not My.Computer.FileSystem.DirectoryExists(queryPath) Then
-        'Otherwise, use the our custom path
+        'Otherwise, use the folder on the first line of zipconfig.txt
         Try
-          Dim configPath = IO.File.ReadAllText(Application.StartupPath + "\Plugins\zipconfig.txt")
+          Dim configPath = IO.File.ReadAllLines(Application.StartupPath + "\Plugins\zipconfig.txt")(0)
           If Not My.Computer.FileSystem.DirectoryExists(configPath) Then configPath = My.Computer.FileSystem.SpecialDirectories.MyDocuments
           queryPath = configPath
         Catch ex As Exception

@@ -32,27 +32,37 @@ Public Module TestHost
 
     ''' <summary>
     ''' Clicks the menu item and hands each form that opens (the dialog, Options, the save dialog) to
-    ''' handle; message boxes are closed and their texts returned. A dialog left open is closed.
+    ''' handle; message boxes are closed and their texts returned. A dialog left open is closed, and
+    ''' what handle throws is thrown here.
     ''' </summary>
     Public Function Drive(ByVal app As ActApplication, ByVal urn As String, ByVal handle As Action(Of Form)) As List(Of String)
         Dim messages As New List(Of String)
         Dim seen As New HashSet(Of Form)
+        Dim failure As Exception = Nothing
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form)().ToList()
                                        If Not seen.Add(f) Then Continue For
-                                       If f.GetType().Name = "MessageBoxForm" Then
-                                           messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                                           f.Close()
-                                       Else
-                                           handle(f)
-                                           If TypeOf f Is ZipPlugin.ZipSearch AndAlso f.Visible Then f.Close()
-                                       End If
+                                       ' Posted, so that the timer ticks on while a modal form that it opens is shown.
+                                       f.BeginInvoke(Sub()
+                                                         If f.GetType().Name = "MessageBoxForm" Then
+                                                             messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                                             f.Close()
+                                                         Else
+                                                             Try
+                                                                 handle(f)
+                                                             Catch ex As Exception
+                                                                 failure = If(failure, ex)
+                                                             End Try
+                                                             If (TypeOf f Is ZipPlugin.ZipSearch OrElse failure IsNot Nothing) AndAlso f.Visible Then f.Close()
+                                                         End If
+                                                     End Sub)
                                    Next
                                End Sub
         timer.Start()
         app.Explorer.CommandBarCollection("Connected Menus").ControlCollection(urn).MenuItem.PerformClick()
         timer.Stop()
+        If failure IsNot Nothing Then Throw failure
         Return messages
     End Function
 
@@ -81,12 +91,16 @@ Public Module TestHost
         Next
     End Sub
 
+    Public Function Buttons(ByVal c As Control) As IEnumerable(Of Button)
+        Return c.Controls.OfType(Of Button)().Concat(c.Controls.Cast(Of Control)().SelectMany(AddressOf Buttons))
+    End Function
+
     Public Function Control(Of T As Control)(ByVal f As Form, ByVal name As String) As T
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
-    ''' <summary>The first column (the contact or company name) of each row of a list.</summary>
+    ''' <summary>The first column (the contact or company name) of each row of a list, sorted.</summary>
     Public Function Names(ByVal rows As List(Of System.Data.DataRow)) As String()
-        Return rows.Select(Function(r) CStr(r(0))).ToArray()
+        Return rows.Select(Function(r) CStr(r(0))).OrderBy(Function(n) n).ToArray()
     End Function
 End Module
