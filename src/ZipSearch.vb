@@ -170,6 +170,10 @@ Public Class ZipSearch
       My.Settings.logBothComp = rbAnd.Checked
       My.Settings.zipCompUSA = rbUSA.Checked
     End If
+    ' Mono saves a setting that still holds its default as empty, so each is set before saving.
+    For Each value As System.Configuration.SettingsPropertyValue In My.Settings.PropertyValues
+      value.PropertyValue = value.PropertyValue
+    Next
     My.Settings.Save()
   End Sub
 

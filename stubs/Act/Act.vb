@@ -29,7 +29,7 @@ Namespace Act.UI
         Public ReadOnly Property UIContactManager As UIManager
         Public ReadOnly Property UICompanyManager As UIManager
         ''' <summary>The main window's list view, where ShowListView puts the current list.</summary>
-        Public ReadOnly Property ListView As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True}
+        Public ReadOnly Property ListView As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False}
         Friend ReadOnly Commands As New Dictionary(Of String, CommandHandler)
 
         Public Event AfterLogon As EventHandler
