@@ -18,25 +18,16 @@ Public Class ZipSearchTests
         Assert.Equal(3, CType(app.ListView.DataSource, System.Data.DataTable).Rows.Count)
     End Sub
 
-    <Fact>
-    Public Sub CanadianCodeHasNoCountryFilter()
+    <Theory>
+    <InlineData("txtZip=K1A 0B1", "Henri Hebert")>
+    <InlineData("rbMexico|txtZip=06700", "Jorge Juarez")>
+    <InlineData("rbArea|txtArea=310", "Alice Adams|Bob Brown|Gina Gray")>
+    Public Sub CanadianMexicanAndAreaCodeSearchesFindTheirContacts(ByVal steps As String, ByVal expected As String)
+        ' Canadian codes have no country filter, Mexican ones keep Mexican countries, and an area
+        ' code matches phones with and without parentheses.
         Dim app = Start()
-        Run(app, ContactItem, "txtZip=K1A 0B1")
-        Assert.Equal({"Henri Hebert"}, Names(app.ApplicationState.CurrentContactList))
-    End Sub
-
-    <Fact>
-    Public Sub MexicanCodeKeepsMexicanCountries()
-        Dim app = Start()
-        Run(app, ContactItem, "rbMexico", "txtZip=06700")
-        Assert.Equal({"Jorge Juarez"}, Names(app.ApplicationState.CurrentContactList))
-    End Sub
-
-    <Fact>
-    Public Sub AreaCodeMatchesPhonesWithAndWithoutParentheses()
-        Dim app = Start()
-        Run(app, ContactItem, "rbArea", "txtArea=310")
-        Assert.Equal({"Alice Adams", "Bob Brown", "Gina Gray"}, Names(app.ApplicationState.CurrentContactList))
+        Run(app, ContactItem, steps.Split("|"c))
+        Assert.Equal(expected.Split("|"c), Names(app.ApplicationState.CurrentContactList))
     End Sub
 
     <Fact>

@@ -168,8 +168,8 @@ Namespace Act.Framework
         Public Sub New(ByVal databasePath As String)
             Data.ReadXml(databasePath)
             ActDatabase.DatabasePath = Path.GetFullPath(databasePath)
-            Contacts = New Contacts.ContactManager(Data.Tables("contact"))
-            Companies = New Companies.CompanyManager(Data.Tables("company"))
+            Contacts = New Contacts.ContactManager With {.Table = Data.Tables("contact")}
+            Companies = New Companies.CompanyManager With {.Table = Data.Tables("company")}
             Lookups = New Lookups.LookupManager(Data)
         End Sub
 
@@ -210,14 +210,10 @@ Namespace Act.Framework.Contacts
     End Class
 
     Public Class ContactManager
-        Private ReadOnly table As DataTable
-
-        Friend Sub New(ByVal table As DataTable)
-            Me.table = table
-        End Sub
+        Friend Table As DataTable
 
         Public Function GetContactFieldDescriptors() As ContactFieldDescriptor()
-            Return FieldDescriptor.ForTable(Of ContactFieldDescriptor)(table)
+            Return FieldDescriptor.ForTable(Of ContactFieldDescriptor)(Table)
         End Function
     End Class
 
@@ -230,14 +226,10 @@ Namespace Act.Framework.Companies
     End Class
 
     Public Class CompanyManager
-        Private ReadOnly table As DataTable
-
-        Friend Sub New(ByVal table As DataTable)
-            Me.table = table
-        End Sub
+        Friend Table As DataTable
 
         Public Function GetCompanyFieldDescriptors() As CompanyFieldDescriptor()
-            Return FieldDescriptor.ForTable(Of CompanyFieldDescriptor)(table)
+            Return FieldDescriptor.ForTable(Of CompanyFieldDescriptor)(Table)
         End Function
     End Class
 
