@@ -148,6 +148,15 @@ Public Class ZipClass
     End Sub
 
     ''' <summary>
+    ''' The database is expected in a Plugins folder beside the running executable.
+    ''' </summary>
+    Private ReadOnly Property ConnectionString As String
+        Get
+            Return "Data Source=" + Application.StartupPath + "\Plugins\ZipData.sqlite;Version=3;Password=" & SqlLiteDBPassword
+        End Get
+    End Property
+
+    ''' <summary>
     ''' Returns Nothing rather than an empty list when the code is not found. Otherwise it returns
     ''' each matching code once.
     ''' </summary>
@@ -191,8 +200,6 @@ Public Class ZipClass
 
         End If
 
-        ' The database is expected in a Plugins folder beside the running executable.
-        Dim ConnectionString As String = "Data Source=" + Application.StartupPath + "\Plugins\ZipData.sqlite;Version=3;Password=" & SqlLiteDBPassword
         Using conn As New SQLite.SQLiteConnection(ConnectionString)
             conn.Open()
             Using sqlite_cmd As New SQLite.SQLiteCommand(conn)
@@ -292,7 +299,6 @@ Math.Sin(Deg2Rad(HaystackLat)) _
             {"PostalDataMX", New FileHelperEngine(Of PostalCodeImportRecordMX)().ReadFile(dataFolder & "\PostalDataMX.csv").Select(Function(r) r.ConvertToPostalCodeImportRecord())}}
 
         IO.Directory.CreateDirectory(Application.StartupPath + "\Plugins")
-        Dim ConnectionString As String = "Data Source=" + Application.StartupPath + "\Plugins\ZipData.sqlite;Version=3;Password=" & SqlLiteDBPassword
         Using conn As New SQLite.SQLiteConnection(ConnectionString)
             conn.Open()
             Dim existing = GetListTables(conn)
