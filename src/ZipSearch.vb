@@ -421,7 +421,7 @@ Public Class ZipSearch
           criteria(criteria.Count - 1).RightParentheses = criteria(criteria.Count - 1).RightParentheses + 1
 
           'Check to see if the zip starts with a letter
-          If Not System.Text.RegularExpressions.Regex.IsMatch(txtZip.Text.Substring(0, 1), "[A-Z]") Then
+          If Not System.Text.RegularExpressions.Regex.IsMatch(Trim(txtZip.Text.ToUpper).Substring(0, 1), "[A-Z]") Then
             'If it starts with a number, filter out all the locations outside of mexico and usa
 
             criteria(0).LeftParentheses = criteria(0).LeftParentheses + 1

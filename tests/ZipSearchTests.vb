@@ -20,6 +20,7 @@ Public Class ZipSearchTests
 
     <Theory>
     <InlineData("txtZip=K1A 0B1", "Henri Hebert")>
+    <InlineData("txtZip=k1a 0b1", "Henri Hebert")>
     <InlineData("rbMexico|txtZip=06700", "Jorge Juarez")>
     <InlineData("rbArea|txtArea=310", "Alice Adams|Bob Brown|Gina Gray")>
     Public Sub CanadianMexicanAndAreaCodeSearchesFindTheirContacts(ByVal steps As String, ByVal expected As String)
