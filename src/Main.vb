@@ -62,9 +62,9 @@ Public Class Main
             ' never overwritten.
             If My.Computer.FileSystem.FileExists(Application.StartupPath & "\Plugins\zipconfig.txt") = False Then
                 ' The first line is the query folder taken from the database path, e.g.
-                ' "C:\Data\Contacts.ADF" gives "C:\Data\Contacts-database files\Queries\". Replace
-                ' is case-sensitive, so only an upper-case ".ADF" is rewritten.
-                Dim lines() As String = {HostApplication.ActFramework.ActDatabase.DatabasePath.Replace(".ADF", "-database files\Queries\"), "False", "False", "False", "False"}
+                ' "C:\Data\Contacts.ADF" gives "C:\Data\Contacts-database files\Queries\". The
+                ' extension is matched in any case, so ".adf" is rewritten too.
+                Dim lines() As String = {Replace(HostApplication.ActFramework.ActDatabase.DatabasePath, ".ADF", "-database files\Queries\", Compare:=CompareMethod.Text), "False", "False", "False", "False"}
                 IO.File.WriteAllLines(Application.StartupPath & "\Plugins\zipconfig.txt", lines)
             End If
 
@@ -76,10 +76,8 @@ Public Class Main
 #End Region
 
         Catch ex As Exception
+            ' The error is shown and the host goes on; the steps after the failing one are skipped.
             MsgBox("Zip Load Error:" & ex.ToString)
-            ' MsgBox blocks until dismissed, so the error is shown before the host process is
-            ' ended.
-            System.Diagnostics.Process.GetCurrentProcess().Kill()
         End Try
 
 
@@ -99,6 +97,7 @@ Public Class Main
             ' False opens the dialog for contacts; CompanyZIP passes True for companies.
             frmSearch = New ZipSearch(Act.UI.ActApplication.Instance, zs, False)
             frmSearch.ShowDialog()
+            frmSearch.Dispose()
 
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -111,6 +110,7 @@ Public Class Main
 
             frmSearch = New ZipSearch(Act.UI.ActApplication.Instance, zs, True)
             frmSearch.ShowDialog()
+            frmSearch.Dispose()
 
 
         Catch ex As Exception

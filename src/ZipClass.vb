@@ -230,14 +230,16 @@ Public Class ZipClass
 
                 maxLat = Rad2Deg(CalculateLatitudeCoordinate(Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(180), MaxDistance))
                 minLat = Rad2Deg(CalculateLatitudeCoordinate(Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(0), MaxDistance))
-                maxLon = Rad2Deg(CalculateLongitudeCoordinate(Deg2Rad(HaystackLong), Deg2Rad(HaystackLat), Deg2Rad(maxLat), EARTH_RADIUS, Deg2Rad(270), MaxDistance))
-                minLon = Rad2Deg(CalculateLongitudeCoordinate(Deg2Rad(HaystackLong), Deg2Rad(HaystackLat), Deg2Rad(maxLat), EARTH_RADIUS, Deg2Rad(90), MaxDistance))
+                ' East and west take the start latitude as the end point's, so the box spans the
+                ' whole radius there.
+                maxLon = Rad2Deg(CalculateLongitudeCoordinate(Deg2Rad(HaystackLong), Deg2Rad(HaystackLat), Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(270), MaxDistance))
+                minLon = Rad2Deg(CalculateLongitudeCoordinate(Deg2Rad(HaystackLong), Deg2Rad(HaystackLat), Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(90), MaxDistance))
 
                 ' The box is only a cheap prefilter. Each returned row is checked against the
                 ' exact distance below.
                 sqlite_cmd.CommandText = "Select PostalCode,Latitude,Longitude from " + TableName + " Where Latitude <= @maxlat And Latitude >= @minlat And Longitude >= @minlong And Longitude <= @maxlong"
 
-                sqlite_cmd.Parameters.AddWithValue("@minlat", maxLon)
+                sqlite_cmd.Parameters.AddWithValue("@minlat", maxLat)
                 sqlite_cmd.Parameters.AddWithValue("@maxlat", minLat)
                 sqlite_cmd.Parameters.AddWithValue("@minlong", maxLon)
                 sqlite_cmd.Parameters.AddWithValue("@maxlong", minLon)

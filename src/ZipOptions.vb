@@ -11,7 +11,9 @@ Public Class ZipOptions
     End Sub
 
     Private Sub btnUpdate_Click(sender As System.Object, e As System.EventArgs) Handles btnUpdate.Click
-        Dim lines() As String = File.ReadAllLines(Application.StartupPath & "\Plugins\zipconfig.txt")
+        ' A missing file or missing lines take the values of a new file: no folder, "False".
+        Dim lines() As String = If(File.Exists(Application.StartupPath & "\Plugins\zipconfig.txt"), File.ReadAllLines(Application.StartupPath & "\Plugins\zipconfig.txt"), New String() {})
+        lines = lines.Concat({"", "False", "False", "False", "False"}.Skip(lines.Length)).ToArray()
         Dim count = IIf(parent.companyLookup, 2, 0)
         If Not chkField1.Checked Then
             lines(1 + count) = "disabled"

@@ -258,8 +258,8 @@ Public Class ZipSearch
 
   Private Function getCriteria() As Act.Framework.Lookups.Criteria()
 
-    ' Any exception in here is swallowed and the function returns Nothing, which callers treat the
-    ' same as a validation failure.
+    ' Any exception in here is shown and the function returns Nothing, which callers treat the same
+    ' as a validation failure.
     Try
       ' Holds the postal-code column here; the area-code branch replaces it with the Phone column.
       Dim areaCode = Act.UI.ActApplication.Instance.ActFramework.Lookups.GetCriteriaColumn(zipfield, True)
@@ -368,8 +368,8 @@ Public Class ZipSearch
         'Group zip codes based on the first 2 letters
         Dim groupDict As New Dictionary(Of String, List(Of String))
         For Each zipcode In zipcodes
-          ' A code shorter than two characters throws here, and the outer Catch then makes
-          ' getCriteria return Nothing with no message.
+          ' A code shorter than two characters throws here, and the outer Catch then shows the
+          ' error and returns Nothing.
           Dim prefix = zipcode.Substring(0, 2)
 
           Dim zipList As List(Of String)
@@ -464,7 +464,7 @@ Public Class ZipSearch
       End If
 
     Catch ex As Exception
-
+      MsgBox(ex.ToString)
     End Try
 
   End Function
@@ -472,8 +472,8 @@ Public Class ZipSearch
   Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSearch.Click
 
     Try
-      ' Disabled while running to block a second click. Each early return re-enables it, and
-      ' success closes the form.
+      ' Disabled while running to block a second click. Each early return and an error re-enable
+      ' it, and success closes the form.
       btnSearch.Enabled = False
 
       ' Settings are saved before validation, so invalid input is still remembered.
@@ -519,6 +519,7 @@ Public Class ZipSearch
 
     Catch ex As Exception
       MsgBox(ex.ToString)
+      btnSearch.Enabled = True
     End Try
 
   End Sub
@@ -526,7 +527,7 @@ Public Class ZipSearch
   Private Sub btnSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSave.Click
     Try
       'Open the folder of all the other existing quries (assuming same format of ADF folder)
-      queryPath = HostApplication.ActFramework.ActDatabase.DatabasePath().Replace(".ADF", "-database files\Queries\")
+      queryPath = Replace(HostApplication.ActFramework.ActDatabase.DatabasePath(), ".ADF", "-database files\Queries\", Compare:=CompareMethod.Text)
       If Not My.Computer.FileSystem.DirectoryExists(queryPath) Then
         'Otherwise, use the folder on the first line of zipconfig.txt
         Try
@@ -561,7 +562,7 @@ Public Class ZipSearch
           ' selection is used, so a typed filter value is not part of the name.
           sfd.FileName = String.Format("Postal Code {2} - {0} to {1} Miles - {3}", lower, upper, zip, dropField1.SelectedItem)
         Else
-          sfd.FileName = String.Format("Area Code - {0} - {1}", IIf(lower = 0, "", CStr(lower) + " to "), txtArea.Text, dropField1.SelectedItem)
+          sfd.FileName = String.Format("Area Code - {1} - {2}", IIf(lower = 0, "", CStr(lower) + " to "), txtArea.Text, dropField1.SelectedItem)
         End If
 
         sfd.InitialDirectory = queryPath

@@ -29,5 +29,13 @@ Public Class MainTests
         app.Logon()
         Assert.Equal(1, ItemCount(app, "act-ui://com.act/application/menu/contact"))
         Assert.Equal(1, ItemCount(app, "act-ui://com.act/application/menu/group/company"))
+
+        ' A config file that cannot be written is reported, and the host goes on.
+        File.Delete(ConfigPath)
+        Directory.CreateDirectory(ConfigPath)
+        Dim messages = Drive(AddressOf app.Logon, Nothing)
+        Directory.Delete(ConfigPath)
+        Assert.StartsWith("Zip Load Error:", messages.Single())
+        Assert.Equal(1, ItemCount(app, "act-ui://com.act/application/menu/contact"))
     End Sub
 End Class

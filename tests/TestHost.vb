@@ -36,6 +36,11 @@ Public Module TestHost
     ''' what handle throws is thrown here.
     ''' </summary>
     Public Function Drive(ByVal app As ActApplication, ByVal urn As String, ByVal handle As Action(Of Form)) As List(Of String)
+        Return Drive(Sub() app.Explorer.CommandBarCollection("Connected Menus").ControlCollection(urn).MenuItem.PerformClick(), handle)
+    End Function
+
+    ''' <summary>As above, for any step that may open forms.</summary>
+    Public Function Drive(ByVal start As Action, ByVal handle As Action(Of Form)) As List(Of String)
         Dim messages As New List(Of String)
         Dim seen As New HashSet(Of Form)
         Dim failure As Exception = Nothing
@@ -60,7 +65,7 @@ Public Module TestHost
                                    Next
                                End Sub
         timer.Start()
-        app.Explorer.CommandBarCollection("Connected Menus").ControlCollection(urn).MenuItem.PerformClick()
+        start()
         timer.Stop()
         If failure IsNot Nothing Then Throw failure
         Return messages

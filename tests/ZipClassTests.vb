@@ -24,6 +24,9 @@ Public Class ZipClassTests
         Assert.Equal({"90210", "90211", "90401", "91101"}, Search("90210-1234", True, 0, 25))
         Assert.Equal({"90210", "90211", "90401", "91101", "91706"}, Search("90210", True, 0, 26))
         Assert.Equal({"90401", "91101"}, Search("90210", True, 5, 25))
+        ' East of 0 degrees longitude, and at the eastern edge of a wide radius.
+        Assert.Equal({"96910"}, Search("96910", True, 0, 25))
+        Assert.Contains("85004", Search("90210", True, 0, 370))
     End Sub
 
     <Fact>

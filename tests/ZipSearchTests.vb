@@ -115,6 +115,12 @@ Public Class ZipSearchTests
                                     If TypeOf f Is ZipPlugin.ZipSearch Then Input(f, "btnOptions")
                                 End Sub)
         Assert.Equal({"Open, Closed", "disabled", "disabled", "false"}, File.ReadAllLines(ConfigPath).Skip(1))
+        File.Delete(ConfigPath)
+        Drive(app, ContactItem, Sub(f)
+                                    If TypeOf f Is ZipPlugin.ZipOptions Then Input(f, "txtField1=Open", "btnUpdate")
+                                    If TypeOf f Is ZipPlugin.ZipSearch Then Input(f, "btnOptions")
+                                End Sub)
+        Assert.Equal({"", "Open", "false", "False", "False"}, File.ReadAllLines(ConfigPath))
     End Sub
 
     <Fact>
