@@ -129,7 +129,7 @@ End Class
 
 Public Class ZipClass
 
-    Private SqlLiteDBPassword As String = "<sqlite-db-password>"
+    Private SQLiteDBPassword As String = "<sqlite-db-password>"
     ''' <summary>
     ''' This is the Earth's radius in miles, so every distance here, including MinDistance and
     ''' MaxDistance, is in miles.
@@ -152,7 +152,7 @@ Public Class ZipClass
     ''' </summary>
     Private ReadOnly Property ConnectionString As String
         Get
-            Return "Data Source=" + Application.StartupPath + "\Plugins\ZipData.sqlite;Version=3;Password=" & SqlLiteDBPassword
+            Return "Data Source=" + Application.StartupPath + "\Plugins\ZipData.sqlite;Version=3;Password=" & SQLiteDBPassword
         End Get
     End Property
 
@@ -169,10 +169,10 @@ Public Class ZipClass
         Dim TableName As String
 
         EventLog.WriteEntry("Zip Plugin", "Searching for Zip: " & Needle & ", search USA = " & CStr(SearchUSA) & ", min: " & CStr(MinDistance) & ", Max: " & CStr(MaxDistance))
-        Dim maxLat As Single
-        Dim maxLon As Single
         Dim minLat As Single
         Dim minLon As Single
+        Dim maxLat As Single
+        Dim maxLon As Single
 
         Dim distance As Double
         Dim secondHaystackLat As Decimal
@@ -228,24 +228,24 @@ Public Class ZipClass
 
                 EventLog.WriteEntry("Zip Plugin", "Starting Lat: " & CStr(HaystackLat) & ", Starting Lon: " & CStr(HaystackLong))
 
-                maxLat = Rad2Deg(CalculateLatitudeCoordinate(Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(180), MaxDistance))
-                minLat = Rad2Deg(CalculateLatitudeCoordinate(Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(0), MaxDistance))
+                minLat = Rad2Deg(CalculateLatitudeCoordinate(Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(180), MaxDistance))
+                maxLat = Rad2Deg(CalculateLatitudeCoordinate(Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(0), MaxDistance))
                 ' East and west take the start latitude as the end point's, so the box spans the
                 ' whole radius there.
-                maxLon = Rad2Deg(CalculateLongitudeCoordinate(Deg2Rad(HaystackLong), Deg2Rad(HaystackLat), Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(270), MaxDistance))
-                minLon = Rad2Deg(CalculateLongitudeCoordinate(Deg2Rad(HaystackLong), Deg2Rad(HaystackLat), Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(90), MaxDistance))
+                minLon = Rad2Deg(CalculateLongitudeCoordinate(Deg2Rad(HaystackLong), Deg2Rad(HaystackLat), Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(270), MaxDistance))
+                maxLon = Rad2Deg(CalculateLongitudeCoordinate(Deg2Rad(HaystackLong), Deg2Rad(HaystackLat), Deg2Rad(HaystackLat), EARTH_RADIUS, Deg2Rad(90), MaxDistance))
 
                 ' The box is only a cheap prefilter. Each returned row is checked against the
                 ' exact distance below.
                 sqlite_cmd.CommandText = "Select PostalCode,Latitude,Longitude from " + TableName + " Where Latitude <= @maxlat And Latitude >= @minlat And Longitude >= @minlong And Longitude <= @maxlong"
 
-                sqlite_cmd.Parameters.AddWithValue("@minlat", maxLat)
-                sqlite_cmd.Parameters.AddWithValue("@maxlat", minLat)
-                sqlite_cmd.Parameters.AddWithValue("@minlong", maxLon)
-                sqlite_cmd.Parameters.AddWithValue("@maxlong", minLon)
+                sqlite_cmd.Parameters.AddWithValue("@minlat", minLat)
+                sqlite_cmd.Parameters.AddWithValue("@maxlat", maxLat)
+                sqlite_cmd.Parameters.AddWithValue("@minlong", minLon)
+                sqlite_cmd.Parameters.AddWithValue("@maxlong", maxLon)
 
                 EventLog.WriteEntry("Zip Plugin", "Starting Lat: " & CStr(HaystackLat) & ", Starting Lon: " & CStr(HaystackLong))
-                EventLog.WriteEntry("Zip Plugin", String.Format("Bounding MinLat: {0:f6}, MaxLat: {1:f6}, MinLon: {2:f6}, MaxLon: {3:f6}", maxLat, minLat, maxLon, minLon))
+                EventLog.WriteEntry("Zip Plugin", String.Format("Bounding MinLat: {0:f6}, MaxLat: {1:f6}, MinLon: {2:f6}, MaxLon: {3:f6}", minLat, maxLat, minLon, maxLon))
                 Using data = sqlite_cmd.ExecuteReader
 
                     While data.Read()
