@@ -191,36 +191,36 @@ Public Class ZipSearch
       txtField2.Visible = True
       dropField2.Visible = False
 
-      Dim str As String() = IO.File.ReadAllLines(Application.StartupPath + "\Plugins\zipconfig.txt")
+      Dim lines As String() = IO.File.ReadAllLines(Application.StartupPath + "\Plugins\zipconfig.txt")
 
       Dim index = IIf(companyLookup, 2, 0)
 
       ' With fewer than five lines, or if the file can't be read, both filters stay as free-text
       ' boxes.
-      If str.Count < 5 Then
+      If lines.Count < 5 Then
         Exit Sub
       End If
 
       'For field 1
-      If str(1 + index).ToLower.Trim = "disabled" Then
+      If lines(1 + index).ToLower.Trim = "disabled" Then
         txtField1.Visible = False
         dropAct1.Visible = False
-      ElseIf str(1 + index).ToLower.Trim <> "false" Then
+      ElseIf lines(1 + index).ToLower.Trim <> "false" Then
         txtField1.Visible = False
         dropField1.Visible = True
-        For Each s In str(1 + index).Split(",")
+        For Each s In lines(1 + index).Split(",")
           dropField1.Items.Add(s.Trim)
         Next
       End If
 
       'For field 2
-      If str(2 + index).ToLower.Trim = "disabled" Then
+      If lines(2 + index).ToLower.Trim = "disabled" Then
         txtField2.Visible = False
         dropAct2.Visible = False
-      ElseIf str(2 + index).ToLower.Trim <> "false" Then
+      ElseIf lines(2 + index).ToLower.Trim <> "false" Then
         txtField2.Visible = False
         dropField2.Visible = True
-        For Each s In str(2 + index).Split(",")
+        For Each s In lines(2 + index).Split(",")
           dropField2.Items.Add(s.Trim)
         Next
       End If
@@ -262,7 +262,7 @@ Public Class ZipSearch
     ' as a validation failure.
     Try
       ' Holds the postal-code column here; the area-code branch replaces it with the Phone column.
-      Dim areaCode = Act.UI.ActApplication.Instance.ActFramework.Lookups.GetCriteriaColumn(zipfield, True)
+      Dim searchColumn = Act.UI.ActApplication.Instance.ActFramework.Lookups.GetCriteriaColumn(zipfield, True)
       Dim zipcodes As List(Of String) = Nothing
 
       If rbZIP.Checked Then
@@ -383,7 +383,7 @@ Public Class ZipSearch
         Next
 
         'based on the group, make custom postal code critical using STARTS use (followed by OR for each postal code within)
-        Dim lookupCriteriaEx As New List(Of Act.Framework.Lookups.Criteria)
+        Dim postalCriteria As New List(Of Act.Framework.Lookups.Criteria)
         For Each group In groupDict
           Dim subGroup As New List(Of Act.Framework.Lookups.Criteria)
 
@@ -391,9 +391,9 @@ Public Class ZipSearch
           ' criterion's LogicalOperator joins it to the next one, so the group's last Or links it
           ' to the next group. Example: 90210, 90211 and 91001 give ((90 AND (90210 OR 90211)) OR
           ' (91 AND (91001))).
-          subGroup.Add(New Act.Framework.Lookups.Criteria(Act.Framework.Lookups.LogicalOperator.And_Operator, 0, 0, areaCode, Act.Framework.Lookups.OperatorEnum.Starts_Operator, group.Key))
+          subGroup.Add(New Act.Framework.Lookups.Criteria(Act.Framework.Lookups.LogicalOperator.And_Operator, 0, 0, searchColumn, Act.Framework.Lookups.OperatorEnum.Starts_Operator, group.Key))
           For Each zip In group.Value
-            subGroup.Add(New Act.Framework.Lookups.Criteria(Act.Framework.Lookups.LogicalOperator.Or_Operator, 0, 0, areaCode, Act.Framework.Lookups.OperatorEnum.Starts_Operator, zip))
+            subGroup.Add(New Act.Framework.Lookups.Criteria(Act.Framework.Lookups.LogicalOperator.Or_Operator, 0, 0, searchColumn, Act.Framework.Lookups.OperatorEnum.Starts_Operator, zip))
           Next
 
           subGroup(0).LeftParentheses = 1
@@ -401,15 +401,15 @@ Public Class ZipSearch
           ' opening parentheses are closed by the 2 on the last entry.
           subGroup(1).LeftParentheses = 1
           subGroup(subGroup.Count - 1).RightParentheses = 2
-          lookupCriteriaEx.AddRange(subGroup)
+          postalCriteria.AddRange(subGroup)
         Next
 
-        If lookupCriteriaEx.Count > 0 Then
-          lookupCriteriaEx(0).LeftParentheses = lookupCriteriaEx(0).LeftParentheses + 1
-          lookupCriteriaEx(lookupCriteriaEx.Count - 1).RightParentheses = lookupCriteriaEx(lookupCriteriaEx.Count - 1).RightParentheses + 1
+        If postalCriteria.Count > 0 Then
+          postalCriteria(0).LeftParentheses = postalCriteria(0).LeftParentheses + 1
+          postalCriteria(postalCriteria.Count - 1).RightParentheses = postalCriteria(postalCriteria.Count - 1).RightParentheses + 1
         End If
 
-        criteria.AddRange(lookupCriteriaEx)
+        criteria.AddRange(postalCriteria)
 
         If criteria.Count > 0 Then
 
@@ -449,11 +449,11 @@ Public Class ZipSearch
 
       Else
         'CASE: using area code
-        areaCode = Act.UI.ActApplication.Instance.ActFramework.Lookups.GetCriteriaColumn(GetTableField("Phone"), True)
+        searchColumn = Act.UI.ActApplication.Instance.ActFramework.Lookups.GetCriteriaColumn(GetTableField("Phone"), True)
         ' Matches phones stored either as "(555..." or "555...". The second entry ends the
         ' expression.
-        criteria.Add(New Act.Framework.Lookups.Criteria(Act.Framework.Lookups.LogicalOperator.Or_Operator, 1, 0, areaCode, Act.Framework.Lookups.OperatorEnum.Starts_Operator, "(" + txtArea.Text))
-        criteria.Add(New Act.Framework.Lookups.Criteria(Act.Framework.Lookups.LogicalOperator.End, 0, 1, areaCode, Act.Framework.Lookups.OperatorEnum.Starts_Operator, txtArea.Text))
+        criteria.Add(New Act.Framework.Lookups.Criteria(Act.Framework.Lookups.LogicalOperator.Or_Operator, 1, 0, searchColumn, Act.Framework.Lookups.OperatorEnum.Starts_Operator, "(" + txtArea.Text))
+        criteria.Add(New Act.Framework.Lookups.Criteria(Act.Framework.Lookups.LogicalOperator.End, 0, 1, searchColumn, Act.Framework.Lookups.OperatorEnum.Starts_Operator, txtArea.Text))
       End If
 
       If criteria.Count > 0 Then
@@ -635,10 +635,9 @@ Public Class ZipSearch
 
   Private Sub btnOptions_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOptions.Click
     UpdateSettings()
-    Dim s As New ZipOptions(Me)
-    Dim res = s.ShowDialog()
+    Dim options As New ZipOptions(Me)
     ' LoadFields clears both dropdown lists, so their selections are lost after OK.
-    If res = Windows.Forms.DialogResult.OK Then
+    If options.ShowDialog() = Windows.Forms.DialogResult.OK Then
       LoadFields()
     End If
 
