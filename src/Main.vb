@@ -35,7 +35,7 @@ Public Class Main
 
     Public Shared zs As New ZipClass
 
-    Friend Shadows Sub OnLoad(ByVal App As Act.UI.ActApplication) Implements Act.UI.IPlugin.OnLoad
+    Friend Sub OnLoad(ByVal App As Act.UI.ActApplication) Implements Act.UI.IPlugin.OnLoad
 
         HostApplication = App
         HostFramework = App.ActFramework
@@ -139,7 +139,7 @@ Public Class Main
             MenuButton.HasSeparator = Separator
             ' The command is registered under the same URN as the button, which links the click to
             ' Handler.
-            HostApplication.RegisterCommand(urn, New Act.UI.CommandHandler(AddressOf Handler.Invoke), Act.UI.RegisterType.None)
+            HostApplication.RegisterCommand(urn, Handler, Act.UI.RegisterType.None)
             dynamicParent.AddSubItem(MenuButton)
 
         Catch
